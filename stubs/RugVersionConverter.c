@@ -4,7 +4,7 @@
 #include <stdint.h>
 #include <string.h>
 
-int64_t RugVersionConverter(const char *sInputRecord, char *mds2_rec, char *version)
+int32_t RugVersionConverter(const char *sInputRecord, char *mds2_rec, char *version)
 {
     static const char mark[] = "STUB";
     size_t len = strlen(sInputRecord), room = strlen(mds2_rec);

@@ -2,7 +2,7 @@ Public Class frmDemoRugVersionConverter
     Private Declare Function RugVersionConverter Lib "RugVersionConverter.dll" Alias "_RugVersionConverter@12" _
                                 (ByVal sInputRecord As String, _
                                 ByVal mds2_rec As String, _
-                                ByVal version As String) As Long
+                                ByVal version As String) As Integer
 
     Private Sub cmdRun_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRun.Click
         Dim input_file As String
@@ -37,38 +37,40 @@ Public Class frmDemoRugVersionConverter
         outfile = New System.IO.StreamWriter(output_file, False, System.Text.Encoding.Default)
 
 
-        'Initialize record and error counters
-        iCount = 0
-        iError = 0
+        Try
+            'Initialize record and error counters
+            iCount = 0
+            iError = 0
 
 
-        'Pass each record from the input file to the Version Converter DLL.
-        'Then pass the result to the output file
-        While infile.EndOfStream <> True
-            sRecord = infile.ReadLine()
-            iCount = iCount + 1
-            ' The DLL writes its result into this string, so it must be refilled with 1814 spaces
-            ' before every call; only the first 1812 characters are written out.
-            sResult = Space(1814)
-            ' A 5-character buffer the DLL fills; the value shown at the end comes from the last
-            ' call.
-            dll_version = Space(5)
-            lblStatus.Text = "Processing " & iCount
-            lReturn = RugVersionConverter(sRecord, sResult, dll_version)
-            ' Only a return of 1 counts as an error; the record is still written either way.
-            If lReturn = 1 Then
-                iError = iError + 1
-            End If
-            'Write new record to output file
-            outfile.Write(Mid(sResult, 1, 1812) & vbCrLf)
-        End While
+            'Pass each record from the input file to the Version Converter DLL.
+            'Then pass the result to the output file
+            While infile.EndOfStream <> True
+                sRecord = infile.ReadLine()
+                iCount = iCount + 1
+                ' The DLL writes its result into this string, so it must be refilled with 1814 spaces
+                ' before every call; only the first 1812 characters are written out.
+                sResult = Space(1814)
+                ' A 5-character buffer the DLL fills; the value shown at the end comes from the last
+                ' call.
+                dll_version = Space(5)
+                lblStatus.Text = "Processing " & iCount
+                lReturn = RugVersionConverter(sRecord, sResult, dll_version)
+                ' Only a return of 1 counts as an error; the record is still written either way.
+                If lReturn = 1 Then
+                    iError = iError + 1
+                End If
+                'Write new record to output file
+                outfile.Write(Mid(sResult, 1, 1812) & vbCrLf)
+            End While
 
-        'Display processing results
-        lblStatus.Text = iCount & " records processed." & vbLf & iError & " errors encountered." & vbLf & "DLL version: " & dll_version
-
-        'Close input and output files
-        infile.Close()
-        outfile.Close()
+            'Display processing results
+            lblStatus.Text = iCount & " records processed." & vbLf & iError & " errors encountered." & vbLf & "DLL version: " & dll_version
+        Finally
+            'Close input and output files, also when a call or a read or write throws
+            infile.Close()
+            outfile.Close()
+        End Try
 
     End Sub
 
