@@ -4,7 +4,7 @@ Public Class frmDemoRugVersionConverter
                                 ByVal mds2_rec As String, _
                                 ByVal version As String) As Integer
 
-    Private Sub cmdRun_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRun.Click
+    Private Sub cmdRun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRun.Click
         Dim input_file As String
         Dim output_file As String
         Dim infile As System.IO.StreamReader
