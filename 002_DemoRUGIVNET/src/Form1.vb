@@ -28,17 +28,14 @@ Public Class Form1
     Private Sub cmdRun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRun.Click
         Dim dRet As Long
         Dim i AS INTEGER
-        Dim sFileName As String
         Dim sSourceFileName As String
         Dim sDestFileName As String
         Dim io_Stream_Reader As System.IO.StreamReader
         Dim sRecord As String
         Dim io_Stream_Output As System.IO.StreamWriter
-        Dim sInString As String
         Dim sSection As String
         Dim sRehabType As String
         Dim nDummy(72) As Double
-        Dim nCmiArray As Double
         Dim sState As String
         Dim l_Mcare_short_stay As Long
         Dim sAI_code As String
