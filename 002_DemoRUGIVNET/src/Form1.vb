@@ -27,7 +27,7 @@ Public Class Form1
     End Sub
     Private Sub cmdRun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRun.Click
         Dim dRet As Long
-        Dim i AS INTEGER
+        Dim i As Integer
         Dim sSourceFileName As String
         Dim sDestFileName As String
         Dim io_Stream_Reader As System.IO.StreamReader
@@ -104,7 +104,7 @@ Public Class Form1
                 sRecord = io_Stream_Reader.ReadLine
                 i = i + 1
                 ' This loop runs on the UI thread, so the label may not repaint until the loop ends.
-                lblStatus.Text = "Processing " & CStr(i)
+                lblStatus.Text = "Processing " & i
                 sSection = "other"
                 sRehabType = "66"
                 l_Mcare_short_stay = 0
